@@ -27,7 +27,6 @@ Partial Class AnaFrm
         Me.ClientSize = New System.Drawing.Size(800, 450)
         Me.IsMdiContainer = True
         Me.Name = "AnaFrm"
-        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         Me.ResumeLayout(False)
 
     End Sub

@@ -48,7 +48,7 @@ Public Class VeritabaniTestleri
 
         Dim Kolonlar() As String = Split("ili okuladı müdür ögretimyılı resmibaslık meblogoonay meblogoyolu kurumlogoonay kurumlogoyolu düzenadsoyad")
         VT.Sorgu("INSERT INTO Kurum (ili, düzenünvan) VALUES (@p0, @p0)", "ilk satır")
-        VT.Sorgu("INSERT INTO Kurum (" & Join(Kolonlar, ",") & ") VALUES (@p" & Join(Enumerable.Range(0, 10).Select(Function(i) CStr(i)).ToArray(), ",@p") & ")", Kolonlar)
+        VT.Sorgu("INSERT INTO Kurum (" & Join(Kolonlar, ",") & ") VALUES (" & Join(Kolonlar.Select(Function(k, i) "@p" & i).ToArray(), ",") & ")", Kolonlar)
         KurumBilgileriYükleme()
         BaglantıKapat()
         Assert.Equal(Kolonlar, {Kurumili, KurumOkulAdı, KurumMüdür, KurumÖgretimYılı, KurumBaşlık, KurumMEBLogoOnay, KurumMEBLogoYolu,
