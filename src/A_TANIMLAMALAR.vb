@@ -371,20 +371,18 @@ hata:
 
     Public Function TabloKontrol(BaglantıAdı As ADODB.Connection, TabloAdı As String) As Boolean
         Dim sonuc As Boolean = False
-        Dim Lsnuc As Boolean = False
         ' Reuses the module-level rs, so any recordset held there is replaced and then cleared.
         rs = BaglantıAdı.OpenSchema(ADODB.SchemaEnum.adSchemaTables)
         Do While Not (rs.EOF)
             ' The table name must match exactly as stored in the schema.
             If rs.Fields("TABLE_NAME").Value = TabloAdı Then
-                Lsnuc = True
+                sonuc = True
                 Exit Do
             End If
             rs.MoveNext()
         Loop
         rs.Close()
         rs = Nothing
-        sonuc = Lsnuc
         Return sonuc
     End Function
 
