@@ -115,7 +115,6 @@ Module nöb_ögr_modül
 
         uz = Len(Mmetin)
         For i = 1 To uz
-            B = 0
             B = trkBuyuk(Asc(Mid(Mmetin, i, 1)))
             Sonuc = Sonuc + Chr(B)
         Next
@@ -256,7 +255,6 @@ hata:
         Dim Sonuc As Boolean = False
         Dim sQuery As String = ""
         Dim SorguComm As String = ""
-        Sonuc = False
 
         ' Opens the whole table only to read its field names, so the table must already exist.
         SorguComm = "select * from " & TabloAdi
