@@ -185,7 +185,6 @@ Module nöb_ögr_modül
             End While
         End If
 
-10:
         rs.Close()
         rs = Nothing
 
